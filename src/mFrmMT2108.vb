@@ -1239,7 +1239,7 @@ Public Class mFrmMT2108
             strData = strData & Format(CInt(objReader.Item("TENPO")), "#0") & ","
             strData = strData & FncTenpo_Nm_Get(CInt(objReader.Item("TENPO"))) & ","
             strData = strData & Format(CInt(objReader.Item("BUMON")), "#0") & ","
-            strData = strData & fncSIIRE_Nm_Get(CInt(objReader.Item("BUMON"))) & ","
+            strData = strData & fncBUMON_Nm_Get(CInt(objReader.Item("BUMON"))) & ","
 
             ' Oldest year first, matching the title line. "#0" prints no decimal places, so
             ' fractional quantities are rounded in the file.
