@@ -1,0 +1,15 @@
+#!/usr/bin/env bash
+# 全テスト: パッケージ導入、ビルド、使い捨て PostgreSQL (初期設定のポート)、Xvfb 上で xunit。最後に 'N passed, N failed'。
+. "$(dirname "$0")/common.sh"
+PGDATA=$(mktemp -d /tmp/mt2108-pg.XXXXXX)
+trap 'pg_stop "$PGDATA"; rm -rf "$PGDATA"' EXIT
+OUT="$ROOT/tests/bin/Debug/net48"
+rm -rf "$OUT/INI" "$OUT/spool"
+build
+pg_start "$PGDATA"
+cp "$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"xunit.runner.console/2.9.3/tools/net48/* "$OUT/"
+cd "$OUT"
+rc=0
+xvfb-run -a -s "-screen 0 1280x1024x24" mono --debug xunit.console.exe MT2108.Tests.dll -noshadow -appdomains denied -xml r.xml "$@" || rc=$?
+awk -F'"' '/<assembly /{for(i=1;i<NF;i++){if($i~/ passed=$/)p+=$(i+1);if($i~/ failed=$/)f+=$(i+1);if($i~/ errors=$/)e+=$(i+1)}} END{printf "%d passed, %d failed\n",p,f+e}' r.xml
+exit $rc
