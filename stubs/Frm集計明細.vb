@@ -95,11 +95,15 @@ Namespace Frm集計明細
             gintTanaDate = 0
         End Sub
 
-        Private Sub mFrm集計明細_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        '表示のたびに集計して閉じる(Shown は初回の表示にしか来ない)
+        Private Sub mFrm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Not Me.Visible Then Exit Sub
             Me.Opacity = If(gblnFrmDisp, 1.0, 0.0)
-            Me.Refresh()
-            gblnCancel = Not Fnc集計()
-            Me.Close()
+            Me.BeginInvoke(Sub()
+                               Me.Refresh()
+                               gblnCancel = Not Fnc集計()
+                               Me.Close()
+                           End Sub)
         End Sub
 
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++

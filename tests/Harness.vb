@@ -41,18 +41,43 @@ Public Class Harness
         mSteps.AddRange(steps)
         mSteps.Add(Function() Screen Is Nothing OrElse Not Screen.Visible OrElse Key(1))
         GetType(modMT2108).TypeInitializer.Invoke(Nothing, Nothing)
-        Dim t As New Thread(AddressOf Session)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        t.Join()
+        Dim done As New ManualResetEvent(False)
+        UI.BeginInvoke(Sub() Session(done))
+        done.WaitOne()
         If mError IsNot Nothing Then Throw New Exception("session failed: " & mError.Message, mError)
     End Sub
 
-    Private Sub Session()
+    'UI スレッド(全テスト共通、メッセージループは回り続ける)
+    Private Shared mUI As Control
+    Private Shared ReadOnly Property UI As Control
+        Get
+            If mUI Is Nothing Then
+                Dim ready As New ManualResetEvent(False)
+                Dim t As New Thread(Sub()
+                                        mUI = New Control
+                                        mUI.CreateControl()
+                                        ready.Set()
+                                        Application.Run()
+                                    End Sub) With {.IsBackground = True}
+                t.SetApartmentState(ApartmentState.STA)
+                t.Start()
+                ready.WaitOne()
+            End If
+            Return mUI
+        End Get
+    End Property
+
+    'My.MyApplication.OnCreateMainForm と同じくメインフォームを有効にして表示する
+    Private Sub Session(ByVal done As ManualResetEvent)
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Dim tmr As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler tmr.Tick, Sub()
                                  Try
+                                     If mIndex >= mSteps.Count AndAlso Application.OpenForms.Count = 0 Then
+                                         tmr.Dispose()
+                                         done.Set()
+                                         Exit Sub
+                                     End If
                                      If sw.Elapsed.TotalSeconds > 90 Then Throw New TimeoutException("step " & mIndex)
                                      If HandleDialogs() OrElse mIndex >= mSteps.Count Then Exit Sub
                                      Dim i As Integer = mIndex
@@ -67,8 +92,8 @@ Public Class Harness
                                  End Try
                              End Sub
         tmr.Start()
-        Application.Run(New mFrmMT2108)
-        tmr.Dispose()
+        Dim frm As New mFrmMT2108 With {.Enabled = True}
+        frm.Show()
     End Sub
 
     'MsgBox・保存ダイアログに答える

@@ -15,6 +15,9 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.MT2108.mFrmMT2108
+            'Mono: 無効なフォームは Close で閉じず、入力画面の中で閉じたメインフォームでは終了しないため
+            Me.MainForm.Enabled = True
+            AddHandler Me.MainForm.FormClosed, Sub() Global.System.Windows.Forms.Application.Exit()
         End Sub
     End Class
 
