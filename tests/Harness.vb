@@ -13,10 +13,12 @@ Public Class Harness
     Private Shared ReadOnly mbytIni As Byte() = File.ReadAllBytes(IniFile)
 
     Public ReadOnly Messages As New List(Of String)
+    Public LastMsg As String                                   '終了直前のメッセージ行
     Public DialogFile As String
+    Public Opens As Boolean = True                             '入力画面が開くまで待つ
     Private ReadOnly mSteps As New List(Of Func(Of Boolean))
     Private mIndex As Integer
-    Private mError As Exception
+    Friend mError As Exception
 
     Public Shared ReadOnly Property Screen As Frmプリント範囲.mFrmプリント範囲
         Get
@@ -37,10 +39,15 @@ Public Class Harness
 
     '起動してから手順を実行し、最後に F1 で終了する
     Public Sub Run(ByVal ParamArray steps() As Func(Of Boolean))
-        mSteps.Add(Function() Screen IsNot Nothing AndAlso Screen.Visible)
+        If Opens Then mSteps.Add(Function() Screen IsNot Nothing AndAlso Screen.Visible)
         mSteps.AddRange(steps)
-        mSteps.Add(Function() Screen Is Nothing OrElse Not Screen.Visible OrElse Key(1))
+        mSteps.Add(Function()
+                       If Screen Is Nothing OrElse Not Screen.Visible Then Return True
+                       LastMsg = Screen.CntFP.mcntFPstrMsg
+                       Return Key(1)
+                   End Function)
         GetType(modMT2108).TypeInitializer.Invoke(Nothing, Nothing)
+        mCurrent = Me
         Dim done As New ManualResetEvent(False)
         UI.BeginInvoke(Sub() Session(done))
         done.WaitOne()
@@ -80,6 +87,7 @@ Public Class Harness
                                      End If
                                      If sw.Elapsed.TotalSeconds > 90 Then Throw New TimeoutException("step " & mIndex)
                                      If HandleDialogs() OrElse mIndex >= mSteps.Count Then Exit Sub
+                                     If mintBusy > 0 AndAlso Not mModal.Contains(mSteps(mIndex)) Then Exit Sub
                                      Dim i As Integer = mIndex
                                      mIndex += 1
                                      If Not mSteps(i)() Then mIndex = i
@@ -119,11 +127,29 @@ Public Class Harness
         Return False
     End Function
 
-    'ファンクションキー (1～12、Shift は 13～24) を入力画面に押す
+    'ファンクションキー (1～12、Shift は 13～24) を入力画面に押す。処理が終わるまで次の手順は待つ(Modal の手順を除く)
+    Private Shared mintBusy As Integer
+    Private Shared mCurrent As Harness
     Public Shared Function Key(ByVal intKey As Integer) As Boolean
         Dim k As Keys = CType(Keys.F1 + (intKey - 1) Mod 12, Keys) Or If(intKey > 12, Keys.Shift, Keys.None)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Screen, {New KeyEventArgs(k)})
+        mintBusy += 1
+        Screen.BeginInvoke(Sub()
+                               Try
+                                   GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Screen, {New KeyEventArgs(k)})
+                               Catch ex As Exception
+                                   If mCurrent.mError Is Nothing Then mCurrent.mError = ex
+                               Finally
+                                   mintBusy -= 1
+                               End Try
+                           End Sub)
         Return True
+    End Function
+
+    'キーの処理中(モーダル表示中)に実行する手順
+    Private Shared ReadOnly mModal As New HashSet(Of Func(Of Boolean))
+    Public Shared Function Modal(ByVal f As Func(Of Boolean)) As Func(Of Boolean)
+        mModal.Add(f)
+        Return f
     End Function
 
     Public Shared Function Msg(ByVal intNo As Integer) As String
