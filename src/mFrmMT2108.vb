@@ -188,6 +188,8 @@ Public Class mFrmMT2108
         ' gudtCommandData.
         mstrCommand = Command()
         Call subXml_画面定義_Read()
+        ' A definition error has already closed and released this form (message 90).
+        If Me.IsDisposed Then Exit Sub
         ' Sets the store row's text defaults to this terminal's store, e.g. store 12 gives "12"
         ' and "12". Done after the screen definition is read, since that read fills the same row.
         gudt項目Data(1).mstrInitFrom = Format(gintIni店舗, "#0")
@@ -274,6 +276,8 @@ Public Class mFrmMT2108
     Private Sub FrmMT2108_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Const INT_SUM As Integer = 24              ''
         Dim intI As Integer
+        ' Mono still raises Shown for a form that Load has closed.
+        If Me.IsDisposed Then Exit Sub
         With gFrmプリント範囲
 
             AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo

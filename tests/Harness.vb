@@ -80,7 +80,7 @@ Public Class Harness
         Dim tmr As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler tmr.Tick, Sub()
                                  Try
-                                     If mIndex >= mSteps.Count AndAlso Application.OpenForms.Count = 0 Then
+                                     If mIndex >= mSteps.Count AndAlso Application.OpenForms.Cast(Of Form).All(Function(f) f.IsDisposed) Then
                                          tmr.Dispose()
                                          done.Set()
                                          Exit Sub
@@ -100,8 +100,13 @@ Public Class Harness
                                  End Try
                              End Sub
         tmr.Start()
-        Dim frm As New mFrmMT2108 With {.Enabled = True}
-        frm.Show()
+        Try
+            Dim frm As New mFrmMT2108 With {.Enabled = True}
+            frm.Show()
+        Catch ex As Exception
+            mError = ex
+            mIndex = mSteps.Count
+        End Try
     End Sub
 
     'MsgBox・保存ダイアログに答える
