@@ -79,22 +79,26 @@ Public Class InputScreenTests
         File.Delete(Harness.DefFile)
         Dim h As New Harness With {.DialogFile = Path.Combine(Path.GetTempPath(), "mt2108_err.csv")}
         File.Delete(h.DialogFile)
-        h.Run(Function()
-                  With Harness.Screen
-                      For Each c In {Tuple.Create(.txt大分類From, "", "大分類"), Tuple.Create(.txt分類To, "1a", "分類"),
-                                     Tuple.Create(.txt店舗From, "2", "店舗"), Tuple.Create(.txt年月From, "2024-01", "年月")}
-                          Dim strOld As String = c.Item1.Text
-                          c.Item1.Text = c.Item2
-                          Assert.True(.mblnERR_On, c.Item3)
-                          Assert.StartsWith(c.Item3 & "を設定してください", .CntFP.mcntFPstrMsg)
-                          Harness.Key(8)
-                          Assert.Equal(Harness.Msg(17), .CntFP.mcntFPstrMsg)
-                          c.Item1.Text = strOld
-                          Assert.False(.mblnERR_On, c.Item3)
-                      Next
-                  End With
-                  Return True
-              End Function)
+        Dim lst As New List(Of Func(Of Boolean))
+        For Each c In {Tuple.Create("txt大分類From", "", "大分類"), Tuple.Create("txt分類To", "1a", "分類"),
+                       Tuple.Create("txt店舗From", "2", "店舗"), Tuple.Create("txt年月From", "2024-01", "年月")}
+            Dim strOld As String = Nothing
+            Dim txt As Func(Of TextBox) = Function() CType(CallByName(Harness.Screen, c.Item1, CallType.Get), TextBox)
+            lst.Add(Function()
+                        strOld = txt().Text
+                        txt().Text = c.Item2
+                        Assert.True(Harness.Screen.mblnERR_On, c.Item3)
+                        Assert.StartsWith(c.Item3 & "を設定してください", Harness.Screen.CntFP.mcntFPstrMsg)
+                        Return Harness.Key(8)
+                    End Function)
+            lst.Add(Function()
+                        Assert.Equal(Harness.Msg(17), Harness.Screen.CntFP.mcntFPstrMsg)
+                        txt().Text = strOld
+                        Assert.False(Harness.Screen.mblnERR_On, c.Item3)
+                        Return True
+                    End Function)
+        Next
+        h.Run(lst.ToArray)
         Assert.Empty(h.Messages)
         Assert.False(File.Exists(h.DialogFile))
     End Sub

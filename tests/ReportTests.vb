@@ -29,18 +29,9 @@ Public Class ReportTests
                End Function
     End Function
 
-    'キーを画面のメッセージ処理から押し(手順の中で押すとモーダル中にタイマーが動かない)、steps の後、押し終わるまで待つ
+    'キーを押し、その処理中(モーダル表示中)に steps を実行する
     Friend Shared Function 押す(ByVal intKey As Integer, ByVal ParamArray steps() As Func(Of Boolean)) As Func(Of Boolean)()
-        Dim blnEnd As Boolean
-        Dim 押下 As Func(Of Boolean) = Function()
-                                         Harness.Screen.BeginInvoke(Sub()
-                                                                        Harness.Key(intKey)
-                                                                        blnEnd = True
-                                                                    End Sub)
-                                         Return True
-                                     End Function
-        Dim 終了待ち As Func(Of Boolean) = Function() blnEnd
-        Return {押下}.Concat(steps).Concat({終了待ち}).ToArray
+        Return New Func(Of Boolean)() {Function() Harness.Key(intKey)}.Concat(steps.Select(AddressOf Harness.Modal)).ToArray
     End Function
 
     Private Shared ReadOnly Property 年月見出し As String
@@ -81,8 +72,8 @@ Public Class ReportTests
         Dim arrOld As String() = Directory.GetFiles(strDir)
         Dim strMsg As String = Nothing
         Dim h As New Harness
-        h.Run(Function()
-                  Harness.Key(6)
+        h.Run(Function() Harness.Key(6),
+              Function()
                   strMsg = Harness.Screen.CntFP.mcntFPstrMsg
                   Return True
               End Function)
