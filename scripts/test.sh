@@ -9,7 +9,8 @@ build
 pg_start "$PGDATA"
 cp "$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"xunit.runner.console/2.9.3/tools/net48/* "$OUT/"
 cd "$OUT"
-rc=0
-xvfb-run -a -s "-screen 0 1280x1024x24" mono --debug xunit.console.exe MT2108.Tests.dll -noshadow -appdomains denied -xml r.xml "$@" || rc=$?
-awk -F'"' '/<assembly /{for(i=1;i<NF;i++){if($i~/ passed=$/)p+=$(i+1);if($i~/ failed=$/)f+=$(i+1);if($i~/ errors=$/)e+=$(i+1)}} END{printf "%d passed, %d failed\n",p,f+e}' r.xml
-exit $rc
+rm -f r.xml
+# 終了コードは結果ファイルから: Mono は終了時のファイナライザーで閉じたフォームを片付ける際に落ちることがある
+xvfb-run -a -s "-screen 0 1280x1024x24" mono --debug xunit.console.exe MT2108.Tests.dll -noshadow -appdomains denied -xml r.xml "$@" || true
+[ -f r.xml ] || { echo "0 passed, 1 failed"; exit 1; }
+awk -F'"' '/<assembly /{for(i=1;i<NF;i++){if($i~/ passed=$/)p+=$(i+1);if($i~/ failed=$/)f+=$(i+1);if($i~/ errors=$/)e+=$(i+1)}} END{printf "%d passed, %d failed\n",p,f+e; exit (p>0 && f+e==0) ? 0 : 1}' r.xml
