@@ -208,13 +208,27 @@ Namespace CommDB
         Public mcnnMate As NpgsqlConnection
         Public mobjcommDB As clsCommDB
 
+        'パラメータ @p0, @p1 … の SQL を実行(値ひとつ、または表)
         Protected Function pfcScalar(ByVal strSQL As String, ByVal ParamArray objPara() As Object) As Object
-            Using cmd As New NpgsqlCommand(strSQL, mcnnMate)
-                For i As Integer = 0 To objPara.Length - 1
-                    cmd.Parameters.AddWithValue("p" & i, objPara(i))
-                Next
+            Using cmd As NpgsqlCommand = pfcCommand(strSQL, objPara)
                 Return cmd.ExecuteScalar()
             End Using
+        End Function
+
+        Protected Function pfcTable(ByVal strSQL As String, ByVal ParamArray objPara() As Object) As DataTable
+            Dim dtb As New DataTable
+            Using da As New NpgsqlDataAdapter(pfcCommand(strSQL, objPara))
+                da.Fill(dtb)
+            End Using
+            Return dtb
+        End Function
+
+        Private Function pfcCommand(ByVal strSQL As String, ByVal objPara() As Object) As NpgsqlCommand
+            Dim cmd As New NpgsqlCommand(strSQL, mcnnMate)
+            For i As Integer = 0 To objPara.Length - 1
+                cmd.Parameters.AddWithValue("p" & i, objPara(i))
+            Next
+            Return cmd
         End Function
     End Class
 
@@ -253,20 +267,10 @@ Namespace CommDB
         Public Function FncBUMON_DataTable_Get_A(ByVal dtbMain As DataTable, ByVal blnItem As Boolean, ByVal blnAll As Boolean,
                                                  ByVal strFrom As String, ByVal strTo As String,
                                                  ByVal strBumonFrom As String, ByVal strBumonTo As String) As Boolean
-            Dim dtbTenpo As New DataTable
-            Dim dtbBumon As New DataTable
-            Using da As New NpgsqlDataAdapter("SELECT tenpo FROM tenpo WHERE kaisya = @k AND tenpo BETWEEN @f AND @t ORDER BY tenpo", mcnnMate)
-                da.SelectCommand.Parameters.AddWithValue("k", mintKaisya)
-                da.SelectCommand.Parameters.AddWithValue("f", CInt(Val(strFrom)))
-                da.SelectCommand.Parameters.AddWithValue("t", CInt(Val(strTo)))
-                da.Fill(dtbTenpo)
-            End Using
-            Using da As New NpgsqlDataAdapter("SELECT bumon FROM bumon WHERE kaisya = @k AND bumon BETWEEN @f AND @t ORDER BY bumon", mcnnMate)
-                da.SelectCommand.Parameters.AddWithValue("k", mintKaisya)
-                da.SelectCommand.Parameters.AddWithValue("f", CInt(Val(strBumonFrom)))
-                da.SelectCommand.Parameters.AddWithValue("t", CInt(Val(strBumonTo)))
-                da.Fill(dtbBumon)
-            End Using
+            Dim dtbTenpo As DataTable = pfcTable("SELECT tenpo FROM tenpo WHERE kaisya = @p0 AND tenpo BETWEEN @p1 AND @p2 ORDER BY tenpo",
+                                                 mintKaisya, CInt(Val(strFrom)), CInt(Val(strTo)))
+            Dim dtbBumon As DataTable = pfcTable("SELECT bumon FROM bumon WHERE kaisya = @p0 AND bumon BETWEEN @p1 AND @p2 ORDER BY bumon",
+                                                 mintKaisya, CInt(Val(strBumonFrom)), CInt(Val(strBumonTo)))
 
             Dim lstTenpo As New List(Of Integer)
             If blnItem Then
