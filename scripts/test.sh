@@ -9,6 +9,8 @@ build
 pg_start "$PGDATA"
 cp "$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"xunit.runner.console/2.9.3/tools/net48/* "$OUT/"
 cd "$OUT"
+# ファイナライザーでの例外で実行中の xunit が落ちないように (Mono)
+sed -i "s|<runtime>|<runtime><legacyUnhandledExceptionPolicy enabled=\"1\" />|" xunit.console.exe.config
 rm -f r.xml
 # 終了コードは結果ファイルから: Mono は終了時のファイナライザーで閉じたフォームを片付ける際に落ちることがある
 xvfb-run -a -s "-screen 0 1280x1024x24" mono --debug xunit.console.exe MT2108.Tests.dll -noshadow -appdomains denied -xml r.xml "$@" || true
