@@ -649,7 +649,7 @@ Public Class mFrmMT2108
 
         Else
             strData = Split(mXml画面定義.Xml年月日５, ",")
-            Call sub各項目定義変換処理(strData, enmMT2108_項目.年月日４)
+            Call sub各項目定義変換処理(strData, enmMT2108_項目.年月日５)
         End If
 
         If mXml画面定義.Xml店舗１ = Nothing Then
@@ -663,7 +663,7 @@ Public Class mFrmMT2108
 
         Else
             strData = Split(mXml画面定義.Xmlテンダー, ",")
-            Call sub各項目定義変換処理(strData, enmMT2108_項目.年月日４)
+            Call sub各項目定義変換処理(strData, enmMT2108_項目.テンダー)
         End If
         '############################
         '  数値項目を各型に変換
@@ -950,7 +950,7 @@ Public Class mFrmMT2108
                     .txt店舗From.Focus()
                     .txt店舗From.SelectAll()
                 Else
-                    .txt年月日From.Focus()
+                    .txt日付From.Focus()
                     .txt日付From.SelectAll()
                 End If
             Else
@@ -1479,7 +1479,7 @@ Public Class mFrmMT2108
                 Case enmMT2100_Fkey.F17          ''項目データ設定
                     frm設定 = New FrmMT2108_設定()
                     frm設定.ShowDialog()
-                    frm設定 = Nothing
+                    frm設定.Dispose()
                     .CntFP.cntsubFP_Disp(enmMT2100_Fkey.F01)
                 ' F1 copies the operator entered on the child back, so FormClosed saves it.
                 ' Closing this form ends the program.
@@ -1498,7 +1498,7 @@ Public Class mFrmMT2108
                             gintPrintType = 1
 
                             gfrmプレビュー画面.ShowDialog()
-                            gfrmプレビュー画面 = Nothing
+                            gfrmプレビュー画面.Dispose()
 
                         End If
                     End If
@@ -1518,7 +1518,7 @@ Public Class mFrmMT2108
 
                             gfrmプレビュー画面.ShowDialog()
 
-                            gfrmプレビュー画面 = Nothing
+                            gfrmプレビュー画面.Dispose()
 
                             'プリント完了表示
                             With gobjCommDB
@@ -1549,7 +1549,7 @@ Public Class mFrmMT2108
                                 gintPrintType = 3
 
                                 gfrmプレビュー画面.ShowDialog()
-                                gfrmプレビュー画面 = Nothing
+                                gfrmプレビュー画面.Dispose()
                             End If
 
                         Else
