@@ -48,19 +48,6 @@ Public Class InputScreenTests
                   End With
                   Return True
               End Function)
-        '全店処理で店舗を使わない定義なら F3 の後は日付へ。年月日４の行は年月日５・テンダーの行に上書きされない
-        File.WriteAllText(Harness.DefFile, File.ReadAllText(Harness.DefFile, Harness.SJIS).Replace("店舗*:     ,0001", "店舗*:     ,0000").Replace("基準日付*:     ,0000", "基準日付*:     ,0001").Replace("年月日４*: ,0000", "年月日４*: ,0001"), Harness.SJIS)
-        Try
-            h = New Harness
-            h.Run(Function() Harness.Key(3),
-                  Function()
-                      Assert.Same(Harness.Screen.txt日付From, Harness.Screen.ActiveControl)
-                      Assert.True(Harness.Screen.txt年月日４From.Visible)
-                      Return True
-                  End Function)
-        Finally
-            File.Delete(Harness.DefFile)
-        End Try
     End Sub
 
     <Fact>

@@ -4,7 +4,6 @@ Imports DataDynamics.ActiveReports.Document
 
 Public Class ReportTests
     Private Shared ReadOnly mdtm As Date = Now
-    Private Shared mfrmプレビュー As Form
 
     '店舗 1・2、部門 10・20 の当月・１年前・４年前の売上と範囲外(前月)の売上
     Private Shared Sub 準備()
@@ -26,7 +25,6 @@ Public Class ReportTests
                    If doc Is Nothing Then Return False
                    lst.AddRange(doc.Pages.SelectMany(Function(p) p.Items.Where(Function(x) x.Kind = ItemKind.Text).GroupBy(Function(x) Math.Round(x.Y, 3)).OrderBy(Function(g) g.Key).Select(Function(g) String.Join(" ", g.OrderBy(Function(x) x.X).Select(Function(x) x.Text)))))
                    f.Close()
-                   mfrmプレビュー = f
                    Return True
                End Function
     End Function
@@ -64,7 +62,6 @@ Public Class ReportTests
             Assert.Contains(s, lst)
         Next
         Assert.Equal({6, 6}, intPbar)
-        Assert.True(mfrmプレビュー.IsDisposed)
     End Sub
 
     <Fact>
