@@ -192,8 +192,8 @@ Public Class mFrmMT2108
         If Me.IsDisposed Then Exit Sub
         ' Sets the store row's text defaults to this terminal's store, e.g. store 12 gives "12"
         ' and "12". Done after the screen definition is read, since that read fills the same row.
-        gudt項目Data(1).mstrInitFrom = Format(gintIni店舗, "#0")
-        gudt項目Data(1).mstrInitTo = Format(gintIni店舗, "#0")
+        gudt項目Data(enmMT2108_項目.店舗).mstrInitFrom = Format(gintIni店舗, "#0")
+        gudt項目Data(enmMT2108_項目.店舗).mstrInitTo = Format(gintIni店舗, "#0")
 
         ' mudtSYSTM(0) is cleared first, then keyed by company before fncシステム_get.
         Call gobjSystm.subシステム_Clear_All() 'システムオブジェクトの初期化
@@ -525,7 +525,7 @@ Public Class mFrmMT2108
         mXml画面定義.Xml委託 = "Dummy,  棚番号 :     ,0000,019,0220,0350,0000,0000,0999,00000,0000,棚番号                ,000000001,0000000000000,0000099999999,0000000008,00000000,棚番号を設定してください。　０－９９９９９９９９       　　　,                  ,"
         mXml画面定義.Xmlレポート = "Dummy,端末番号 : ,0000,015,0220,0380,0000,0000,0999,00000,0000,端末番号              ,000000001,0000000000000,0000000009999,0000000004,00000000,端末番号を設定してください。　０－９９９９  　　       ,                  ,"
         mXml画面定義.Xmlレジ = "Dummy,委託 :         ,0000,020,0220,0410,0000,0000,0999,00000,0001,0：通常　1:委託       ,000000001,0000000000000,0000000000001,0000000001,00000001,委託区分を設定してください。　０ｏｒ１　　　 　　      　　 ,                  ,"
-        ' Blank or letter values in InitFrom/InitTo convert only for the row stored at index 16;
+        ' Blank or letter values in InitFrom/InitTo convert only for the 品番 row;
         ' in any other row CType to Long throws.
         mXml画面定義.Xml品番 = "Dummy,品番*: 　　　　,0000,021,0220,0436,0000,0000,0030,00000,0000,品番番号　            ,000000001,           ,zzzzzzzzzzzzzzz,0000000015,00000001,品番を設定してください。　　　　　　　　　　　　     　　  ,                  ,"
         mXml画面定義.Xmlカラー = "Dummy,会社*:   　　,0000,021,0220,0220,0000,0000,1391,00000,0000,会社　　　            ,000000001,0000000000000,0000000009999,0000000003,00000001,会社番号を設定してください。　　　　　　　　　　　　     ,                  ,"
@@ -813,7 +813,7 @@ Public Class mFrmMT2108
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
         ' Maps fields 1 to 18 of one item row into gudt項目Data(intI). Numeric fields go through
-        ' CType, so blank or text values throw, except InitFrom/InitTo at index 16.
+        ' CType, so blank or text values throw, except InitFrom/InitTo of the 品番 row.
         Const INTHeder As Integer = 3       ''0～23件
 
         Dim i As Integer = intI
@@ -838,8 +838,8 @@ Public Class mFrmMT2108
         Else
             gudt項目Data(i).mintToTxtFlag = False
         End If
-        ' Index 16 keeps From/To as text and trims only To. All other rows store them as Long.
-        If intI = 16 Then
+        ' The 品番 row keeps From/To as text and trims only To. All other rows store them as Long.
+        If intI = enmMT2108_項目.品番 Then
             gudt項目Data(i).mstrInitFrom = strData(13)
             gudt項目Data(i).mstrInitTo = strData(14).Trim
         Else
@@ -946,7 +946,7 @@ Public Class mFrmMT2108
             ' With all-store processing and a flagged store field, focus starts at the store From
             ' box; otherwise it goes to the date.
             If gintIni処理店舗 = 99999 Then
-                If .gudt項目Data(1).mintFlag = 1 Then
+                If .gudt項目Data(enmMT2108_項目.店舗).mintFlag = 1 Then
                     .txt店舗From.Focus()
                     .txt店舗From.SelectAll()
                 Else
@@ -1483,7 +1483,7 @@ Public Class mFrmMT2108
                     .CntFP.cntsubFP_Disp(enmMT2100_Fkey.F01)
                 ' F1 copies the operator entered on the child back, so FormClosed saves it.
                 ' Closing this form ends the program.
-                Case 1
+                Case enmMT2100_Fkey.F01
                     glngIni担当者 = .glngIni担当者
                     .Close()
                     Call Me.Close() 'システム終了
@@ -1526,7 +1526,7 @@ Public Class mFrmMT2108
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
-                            gFrmプリント範囲.CntFP.cntsubFP_Disp(enmMT2100_Fkey.F05)
+                            gFrmプリント範囲.CntFP.cntsubFP_Disp(cntFkeyPanel.enmMT2100_FP.MSG_INFO)
                         End If
                     End If
                 Case enmMT2100_Fkey.F07
@@ -1780,7 +1780,7 @@ Public Class mFrmMT2108
                     If .FncGET_MSG(22, 22) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp((cntFkeyPanel.enmMT2100_FP.MSG_INFO))
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(cntFkeyPanel.enmMT2100_FP.MSG_INFO)
                 End With
             Case 2
                 With gobjCommDB
