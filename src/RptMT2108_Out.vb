@@ -322,7 +322,7 @@ Public Class RptMT2108_Out
     ''' <summary>
     ''' Called once per detail row; supplies row mintI of gdtbMain or signals EOF.
     ''' </summary>
-    Private Sub RptMT2108_Out2_FetchData(ByVal sender As System.Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptMT2108_Out_FetchData(ByVal sender As System.Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         Dim intData As Integer = 0
         Dim drowData As DataRow
 
@@ -376,7 +376,7 @@ Public Class RptMT2108_Out
         ' DataInitialize on the last row.
         gcntFP.mcntFPintPbar(1) = mintI
         '---プログレスバーにの表示する物を使用 
-        gcntFP.cntsubFP_Disp(6)
+        gcntFP.cntsubFP_Disp(cntFkeyPanel86.cntFkeyPanel.enmMT2100_FP.PROGRESS)
 
         ' Tells ActiveReports a row was supplied, so FetchData is called again.
         eArgs.EOF = False
@@ -459,7 +459,7 @@ Public Class RptMT2108_Out
 
         ' Option group 2 fills lbl11, group 1 fills lbl12 and group 3 fills lbl13. Each label is
         ' shown only when its group's flag is 1.
-        With gudtラジオボックス項目Data(2)
+        With gudtラジオボックス項目Data(enmMT2108_項目.ラジオ2)
             If .mintFlag = 1 Then
                 Me.lbl11.Visible = True
                 ' Types 1 to 8 pick the matching option name, joined to the group name by two
@@ -485,7 +485,7 @@ Public Class RptMT2108_Out
             End If
         End With
 
-        With gudtラジオボックス項目Data(1)
+        With gudtラジオボックス項目Data(enmMT2108_項目.ラジオ1)
             If .mintFlag = 1 Then
                 Me.lbl12.Visible = True
                 Select Case gintRbn1_Type
@@ -509,7 +509,7 @@ Public Class RptMT2108_Out
             End If
         End With
 
-        With gudtラジオボックス項目Data(3)
+        With gudtラジオボックス項目Data(enmMT2108_項目.ラジオ3)
             If .mintFlag = 1 Then
                 Me.lbl13.Visible = True
                 Select Case gintRbn3_Type
@@ -533,7 +533,7 @@ Public Class RptMT2108_Out
             End If
 
         End With
-        With gudt帳票ヘッダー項目Data(1)
+        With gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A)
             ' A colon is appended to the first heading name.
             Me.lblH01.Text = .mstrHeaderNm1 & ":"
             Me.lblH21.Text = .mstrHeaderNm3
@@ -551,16 +551,16 @@ Public Class RptMT2108_Out
 
         ' The ten sub-headings alternate HeaderNm5 and HeaderNm6, giving five pairs from lblH23 to
         ' lblH32.
-        Me.lblH23.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5
-        Me.lblH24.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6
-        Me.lblH25.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5
-        Me.lblH26.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6
-        Me.lblH27.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5
-        Me.lblH28.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6
-        Me.lblH29.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5
-        Me.lblH30.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6
-        Me.lblH31.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5
-        Me.lblH32.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6
+        Me.lblH23.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm5
+        Me.lblH24.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm6
+        Me.lblH25.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm5
+        Me.lblH26.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm6
+        Me.lblH27.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm5
+        Me.lblH28.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm6
+        Me.lblH29.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm5
+        Me.lblH30.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm6
+        Me.lblH31.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm5
+        Me.lblH32.Text = gudt帳票ヘッダー項目Data(enmMT2108_帳票ヘッダー項目.A).mstrHeaderNm6
 
     End Sub
 
